@@ -9,11 +9,11 @@ Public Class Class_RobocopyLogs
         Try
             ' db_to_dt reports failure through error_description, so it must be cleared first or
             ' an older message would end the run.
-            error_description = ""
+            Class_h.error_description = ""
 
-            dt_robocopy = db_to_dt("select * from logs where active=true order by server, log_datei", True, "")
-            If error_description <> "" Then
-                status_fehler_show("Beim Zugriff auf die Tabelle 'logs' ist ein Fehler aufgetreten (" & error_description & ").", True)
+            dt_robocopy = class_h_db.db_to_dt("select * from logs where active=true order by server, log_datei", True, "")
+            If Class_h.error_description <> "" Then
+                status_fehler_show("Beim Zugriff auf die Tabelle 'logs' ist ein Fehler aufgetreten (" & Class_h.error_description & ").", True)
                 Exit Function
             End If
 

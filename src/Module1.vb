@@ -124,7 +124,7 @@ Module Helpers
             End If
             'Absender festlegen
             If xfrom = "" Then
-                xfrom = class_h_db.nz(xdb, 0, "SMTP_from", "")
+                xfrom = Database.GetValueOrDefault(xdb, 0, "SMTP_from", "")
             End If
 
             ' Senders on this fixed domain may only mail when the support address is in To or CC.
@@ -143,15 +143,15 @@ Module Helpers
                     l_pwd = "<SMTP_PASSWORD>"
                 End If
             Else
-                l_server = class_h_db.nz(xdb, 0, "SMTP_Server", "")
+                l_server = Database.GetValueOrDefault(xdb, 0, "SMTP_Server", "")
                 ' A stored port that cannot be converted falls back to 25.
                 Try
-                    l_port = class_h_db.nz(xdb, 0, "SMTP_Server_Port", 25)
+                    l_port = Database.GetValueOrDefault(xdb, 0, "SMTP_Server_Port", 25)
                 Catch ex As Exception
                     l_port = 25
                 End Try
 
-                If class_h_db.nz(xdb, 0, "SMTP_SSL", False) = True Then l_ssl = True
+                If Database.GetValueOrDefault(xdb, 0, "SMTP_SSL", False) = True Then l_ssl = True
                 If Not IsDBNull(xdb.Rows(0).Item("mail_user")) Then l_user = xdb.Rows(0).Item("mail_user")
                 If Not IsDBNull(xdb.Rows(0).Item("mail_pwd")) Then l_pwd = xdb.Rows(0).Item("mail_pwd")
             End If
@@ -171,7 +171,7 @@ Module Helpers
             sp.EnableSsl = l_ssl ' muss true sein bei gmail
             ' This can only switch SSL on, so the fixed SSL setting above is never turned off by
             ' the database.
-            If class_h_db.nz(xdb, 0, "SMTP_SSL", False) = True Then sp.EnableSsl = True
+            If Database.GetValueOrDefault(xdb, 0, "SMTP_SSL", False) = True Then sp.EnableSsl = True
 
             mp.From = New System.Net.Mail.MailAddress(xfrom)
             If xbcc <> "" Then

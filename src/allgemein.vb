@@ -74,7 +74,7 @@ Module allgemein
         vpfad = Class_h.programm_verzeichnis()
         v_db_name = vpfad & Class_h.programm_datei() & ".mdb"
 
-        If Not class_h_file.exists(v_db_name) Then
+        If Not Helpers.h_existiert_datei(v_db_name) Then
 
             MainForm.Cursor = System.Windows.Forms.Cursors.Default
 

@@ -388,7 +388,7 @@ Public Class einstellungen
             Dim fehler As String = ""
             ' The subject and body are fixed test texts. The host, port, SSL flag and login come
             ' from whichever branch ran above.
-            If Class_h_internet.eMail_send(smtp_sender, "", smtp_recipient, smtp_copy, "", "Backup Logs: Test", False, "Test von Robocopy_Logs.exe", "", False, smtp_host, smtp_port, smtp_use_ssl, smtp_user, smtp_pw, "", "") = False Then
+            If Class_h_internet.eMail_send(smtp_sender, "", smtp_recipient, smtp_copy, "", "Backup Logs: Test", False, "Test von Robocopy_Logs.exe", "", False, smtp_host, smtp_port, smtp_use_ssl, smtp_user, smtp_pw, "", "", fehler) = False Then
                 class_eins.status_show(Me, fehler, True)
 
             Else
