@@ -43,9 +43,10 @@ Public Module TestHelpers
     End Sub
 
     ''' <summary>
-    ''' Points the program at db, as InitializeApp and LoadSettings do.
+    ''' Stops the main window's countdown, so that no check run starts inside a test, and points the program at db, as InitializeApp and LoadSettings do.
     ''' </summary>
     Public Sub use_database(db As String)
+        allgemein.MainForm.Timer_Maintenance_start.Enabled = False
         allgemein.v_db_name = db
         allgemein.v_db_zugriff_fehler = False
         Database.db_connect(1, "", "")
