@@ -164,3 +164,28 @@ Public Class SmtpSink
     End Sub
 
 End Class
+
+Public Module DialogHelpers
+
+    ''' <summary>
+    ''' Answers the next modal message box with the button of the given result (Mono's buttons are
+    ''' known by their text).
+    ''' </summary>
+    Public Sub answer_message_box(answer As DialogResult)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                For Each open_form As Form In Application.OpenForms
+                    For Each button As Button In open_form.Controls.OfType(Of Button)()
+                        If open_form.Modal AndAlso button.Text = answer.ToString() Then
+                            timer.Stop()
+                            button.PerformClick()
+                            Return
+                        End If
+                    Next
+                Next
+            End Sub
+        timer.Start()
+    End Sub
+
+End Module
