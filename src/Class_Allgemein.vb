@@ -22,7 +22,10 @@ Public Class Class_Allgemein
         path.AddLine(0, h - r, 0, r)
         path.AddArc(0, 0, d, d, 180, 90)
 
+        Dim old_region As Region = f.Region
         f.Region = New Region(path)
+        path.Dispose()
+        If Not IsNothing(old_region) Then old_region.Dispose()
         ' Any pixel painted WhiteSmoke becomes see-through, so the WhiteSmoke strips below turn
         ' into gaps around the DarkGray shadow.
         f.TransparencyKey = Color.WhiteSmoke
@@ -34,10 +37,12 @@ Public Class Class_Allgemein
         e.Graphics.FillRectangle(Brushes.WhiteSmoke, rec)
         rec = New Rectangle(voffset_schatten, f.Height - voffset_schatten, f.Width, f.Height)
         Dim gradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(rec, Color.DarkGray, Color.WhiteSmoke, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-        e.Graphics.FillRectangle(Brushes.DarkGray, rec)
+        e.Graphics.FillRectangle(gradientBrush, rec)
+        gradientBrush.Dispose()
         rec = New Rectangle(f.Width - voffset_schatten, voffset_schatten, f.Width, f.Height)
         gradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(rec, Color.DarkGray, Color.WhiteSmoke, System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
-        e.Graphics.FillRectangle(Brushes.DarkGray, rec)
+        e.Graphics.FillRectangle(gradientBrush, rec)
+        gradientBrush.Dispose()
     End Sub
 
     ''' <summary>

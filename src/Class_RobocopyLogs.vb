@@ -1,4 +1,5 @@
 Public Class Class_RobocopyLogs
+    Private Shared toolTip As New ToolTip()
 
     ''' <summary>
     ''' Loads the active log entries into dt_robocopy and appends the empty result columns. Returns
@@ -172,8 +173,6 @@ Public Class Class_RobocopyLogs
 
         ' Stops a pending Timer_Abbruch so it cannot fire during the toggle.
         MainForm.Timer_Abbruch.Enabled = False
-
-        Dim toolTip As New ToolTip()
 
         If MainForm.Timer_Maintenance_start.Enabled Then
             status_show("", False)

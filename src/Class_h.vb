@@ -135,18 +135,19 @@ Public Class Class_h
     End Function
 
     ''' <summary>
-    ''' Rewrites the whole file as lower-case key=value lines, replacing or adding the "drucker"
+    ''' Rewrites the whole file as lower-case key=value lines, replacing or adding the xeintrag
     ''' entry with xwert_neu. Lines without "=" are dropped. A repeated key keeps only its last
     ''' value, which then moves to the end.
     ''' </summary>
     Public Shared Function ini_schreiben(xdatei As String, xeintrag As String, xwert_neu As String) As Boolean
         Dim rückgabe As Boolean = False
         Dim eintrag As String = ""
+        Dim objSR As IO.StreamReader = Nothing
 
         Try
             Dim iniline As String
             Dim objFstream As New IO.FileStream(xdatei, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
-            Dim objSR As New IO.StreamReader(objFstream, System.Text.Encoding.Default)
+            objSR = New IO.StreamReader(objFstream, System.Text.Encoding.Default)
 
             xeintrag = LCase(xeintrag)
             Dim xmlDoc As New System.Xml.XmlDocument()
@@ -164,7 +165,7 @@ Public Class Class_h
                 If index > 0 Then
                     eintrag = LCase(Trim(Left(iniline, index - 1)))
                     xmlZaehler = xmlDoc.CreateNode(System.Xml.XmlNodeType.Attribute, eintrag, "")
-                    If eintrag = "drucker" Then
+                    If eintrag = xeintrag Then
                         eintrag = xwert_neu
                         xdruckerfound = True
                     Else
@@ -178,7 +179,7 @@ Public Class Class_h
             Loop
 
             If Not xdruckerfound Then
-                xmlZaehler = xmlDoc.CreateNode(System.Xml.XmlNodeType.Attribute, "drucker", "")
+                xmlZaehler = xmlDoc.CreateNode(System.Xml.XmlNodeType.Attribute, xeintrag, "")
                 xmlZaehler.Value = xwert_neu
                 rootNode.Attributes.Append(xmlZaehler)
             End If
@@ -202,9 +203,11 @@ Public Class Class_h
 
             objSW.Close()
             objFstream.Close()
+            rückgabe = True
 
         Catch ex As Exception
-
+            If objSR IsNot Nothing Then objSR.Close()
+            error_description = Err.Description
         End Try
 
         Return rückgabe

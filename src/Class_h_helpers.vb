@@ -28,31 +28,30 @@ Public Class Class_h_internet
                                       xhost As String, xport As Integer, xssl As Boolean, xuser As String, xpwd As String,
                                       xreply_to As String, xdomain As String, ByRef xfehler As String) As Boolean
         Try
-            Dim sp As New System.Net.Mail.SmtpClient(xhost, xport)
-            Dim mp As New System.Net.Mail.MailMessage
+            Using sp As New System.Net.Mail.SmtpClient(xhost, xport), mp As New System.Net.Mail.MailMessage
+                mp.From = New System.Net.Mail.MailAddress(xfrom, xfrom_name)
+                For Each xaddress As String In Split(xto, ";")
+                    If Trim(xaddress) <> "" Then mp.To.Add(Trim(xaddress))
+                Next
+                For Each xaddress As String In Split(xcc, ";")
+                    If Trim(xaddress) <> "" Then mp.CC.Add(Trim(xaddress))
+                Next
+                If xbcc <> "" Then mp.Bcc.Add(xbcc)
+                If xreply_to <> "" Then mp.ReplyToList.Add(xreply_to)
+                If xattachment <> "" Then mp.Attachments.Add(New System.Net.Mail.Attachment(xattachment))
+                If ximportance Then mp.Priority = System.Net.Mail.MailPriority.High
 
-            mp.From = New System.Net.Mail.MailAddress(xfrom, xfrom_name)
-            For Each xaddress As String In Split(xto, ";")
-                If Trim(xaddress) <> "" Then mp.To.Add(Trim(xaddress))
-            Next
-            For Each xaddress As String In Split(xcc, ";")
-                If Trim(xaddress) <> "" Then mp.CC.Add(Trim(xaddress))
-            Next
-            If xbcc <> "" Then mp.Bcc.Add(xbcc)
-            If xreply_to <> "" Then mp.ReplyToList.Add(xreply_to)
-            If xattachment <> "" Then mp.Attachments.Add(New System.Net.Mail.Attachment(xattachment))
-            If ximportance Then mp.Priority = System.Net.Mail.MailPriority.High
+                sp.EnableSsl = xssl
+                If xuser <> "" And xpwd <> "" Then
+                    sp.UseDefaultCredentials = False
+                    sp.Credentials = New System.Net.NetworkCredential(xuser, xpwd, xdomain)
+                End If
 
-            sp.EnableSsl = xssl
-            If xuser <> "" And xpwd <> "" Then
-                sp.UseDefaultCredentials = False
-                sp.Credentials = New System.Net.NetworkCredential(xuser, xpwd, xdomain)
-            End If
-
-            mp.Subject = xsubject
-            mp.IsBodyHtml = xhtml
-            mp.Body = xbody
-            sp.Send(mp)
+                mp.Subject = xsubject
+                mp.IsBodyHtml = xhtml
+                mp.Body = xbody
+                sp.Send(mp)
+            End Using
             Return True
         Catch ex As Exception
             xfehler = Err.Description

@@ -40,7 +40,8 @@ Public Class Einstellungen_Log
             'Falls noch kein Datensatz existiert, Datensatz erzeugen
             If nID = 0 Then
                 ' A row holding only the new ID is inserted first, so the load and save below
-                ' always work on an existing row.
+                ' always work on an existing row. The form keeps the ID, so saving again after a
+                ' failed save updates that row.
                 nID = class_h_db.get_next_id("Logs")
                 Dim strSQL As String = "INSERT INTO Logs (ID) VALUES (" & nID & ")"
                 ' Errors come back through Class_h.error_description, so it is cleared before each
@@ -51,6 +52,7 @@ Public Class Einstellungen_Log
                     clsE.Log_status_show(Class_h.error_description, True)
                     Exit Sub
                 End If
+                Me.ID.Text = nID
             End If
             'Datatable mit Eintrag anlegen
             Class_h.error_description = ""
@@ -151,6 +153,7 @@ Public Class Einstellungen_Log
         Dim formGraphics As System.Drawing.Graphics = e.Graphics
         formGraphics.DrawLine(myPen, 0, 180, 900, 180)
         formGraphics.DrawLine(myPen, 0, 35, 900, 35)
+        myPen.Dispose()
     End Sub
 
     Private Sub Log_datei_btn_Click(sender As Object, e As EventArgs) Handles Log_datei_btn.Click

@@ -63,12 +63,12 @@ Module Helpers
         Dim l_attachment As String
         Dim xdb As New DataTable
         Dim l_log As New Class_RobocopyLogs
+        Dim sp As New System.Net.Mail.SmtpClient
+        Dim mp As New System.Net.Mail.MailMessage
 
         Try
             xdb = class_h_db.db_to_dt("select * from einstellungen", False, "")
 
-            Dim sp As New System.Net.Mail.SmtpClient
-            Dim mp As New System.Net.Mail.MailMessage
             Dim l_server As String = ""
             Dim l_port As Integer = 25
             Dim l_user As String = ""
@@ -129,7 +129,7 @@ Module Helpers
 
             ' Senders on this fixed domain may only mail when the support address is in To or CC.
             ' Otherwise the error is shown and logged and nothing is sent. When allowed, fixed
-            ' server settings replace the database values.
+            ' server settings replace the database values; the password is the settings' mail_pwd.
             If Right(xfrom, 14) = "@maker.example" Then
                 If InStr(xto, "support.contact@mail.example") = 0 And InStr(xcc, "support.contact@mail.example") = 0 Then '24.11.2020
                     l_log.status_fehler_show("Fehler beim Versenden des Mails: Ungültiger Empfänger", True)
@@ -140,7 +140,7 @@ Module Helpers
                     l_port = 587
                     l_ssl = True
                     l_user = "status@maker.example"
-                    l_pwd = "<SMTP_PASSWORD>"
+                    l_pwd = Database.GetValueOrDefault(xdb, 0, "mail_pwd", "")
                 End If
             Else
                 l_server = Database.GetValueOrDefault(xdb, 0, "SMTP_Server", "")
@@ -221,6 +221,9 @@ Module Helpers
             ' it to the event log.
             l_log.status_fehler_show("Fehler beim Versenden des Mails: " & Err.Description, True)
             Helpers.write_eventlog("Fehler beim Versenden des Mails: " & Err.Description, True)
+        Finally
+            mp.Dispose()
+            sp.Dispose()
         End Try
     End Function
 
@@ -327,9 +330,11 @@ Module Helpers
                 xstring = Trim(xstring)
 
                 h_ini_einlesen = xstring
+                ts.Close()
                 Exit Function
             End If
         End While
+        ts.Close()
         h_ini_einlesen = ""
     End Function
 
@@ -439,11 +444,11 @@ Module Database
 
         Try
             Call h_db_open()
+            db_connect = (allgemein.Connection.State = ConnectionState.Open)
         Catch exc As Exception
             Class_h.error_description = Err.Description
             db_connect = False
         Finally
-            db_connect = True
             Call h_db_close()
         End Try
     End Function

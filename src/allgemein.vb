@@ -139,12 +139,12 @@ Module allgemein
 
 
         ' The version is read from the first settings row before any schema update, so an empty
-        ' einstellungen table throws here, outside any Try. The table is read again after the
-        ' update because the update may change its columns or values.
-        Update.update_tables(dt_einstellungen.Rows.Item(0)("version"))
+        ' einstellungen table is reported like an unreadable one. The table is read again after
+        ' the update because the update may change its columns or values.
 
 
         Try
+            Update.update_tables(dt_einstellungen.Rows.Item(0)("version"))
 
             dt_einstellungen = class_h_db.db_to_dt("select * from einstellungen", False, "")
 
@@ -313,8 +313,7 @@ Module allgemein
 
             ' FileShare.Read only lets others read. If another process has the log open for
             ' writing, the open fails and the catch below marks the entry as unreadable.
-            Dim fs As New FileStream(xlog_file, FileMode.Open, FileAccess.Read, FileShare.Read)
-            Dim tr As New StreamReader(fs, Encoding.Default)
+            Using fs As New FileStream(xlog_file, FileMode.Open, FileAccess.Read, FileShare.Read), tr As New StreamReader(fs, Encoding.Default)
 
 
             'First parse the file - look for the start and stop events
@@ -467,10 +466,7 @@ Module allgemein
 
             End While
 
-            tr.Close()
-
-            'cleanup
-            fs.Close()
+            End Using
 
         Catch ex As Exception
             dt_robocopy.Rows.Item(xrow)("error") = True
@@ -536,7 +532,7 @@ Module allgemein
         ' Any parsed date before the year 2000 is treated as text that could not be interpreted.
         If Year(xstart) < 2000 Then
             dt_robocopy.Rows.Item(xrow)("error") = True
-            dt_robocopy.Rows.Item(xrow)("message") = "Start-Sequenz (xstart_text) konnte nicht interpretiert werden (Eintrag " & xrow + 1 & ")"
+            dt_robocopy.Rows.Item(xrow)("message") = "Start-Sequenz (" & xstart_text & ") konnte nicht interpretiert werden (Eintrag " & xrow + 1 & ")"
 
             dt_robocopy.AcceptChanges()
 
@@ -558,7 +554,7 @@ Module allgemein
 
         If Year(xende) < 2000 Then
             dt_robocopy.Rows.Item(xrow)("error") = True
-            dt_robocopy.Rows.Item(xrow)("message") = "Ende-Sequenz (xende_text) konnte nicht interpretiert werden (Eintrag " & xrow + 1 & ")"
+            dt_robocopy.Rows.Item(xrow)("message") = "Ende-Sequenz (" & xende_text & ") konnte nicht interpretiert werden (Eintrag " & xrow + 1 & ")"
 
             dt_robocopy.AcceptChanges()
             Exit Sub

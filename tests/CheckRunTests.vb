@@ -81,7 +81,7 @@ Public Class CheckRunTests
         Assert.Equal("Ende-Sequenz nicht gefunden (Eintrag 4)", entry(result, no_end)("message"))
         Assert.Equal("Dirs-Sequenz nicht gefunden (Eintrag 5)", entry(result, no_dirs)("message"))
         Assert.Equal("Files-Sequenz nicht gefunden (Eintrag 6)", entry(result, no_files)("message"))
-        Assert.Equal("Start-Sequenz (xstart_text) konnte nicht interpretiert werden (Eintrag 7)", entry(result, bad_start)("message"))
+        Assert.Equal("Start-Sequenz ( Xyz Abc " & xstart.ToString("dd HH:mm:ss yyyy") & ") konnte nicht interpretiert werden (Eintrag 7)", entry(result, bad_start)("message"))
         Assert.Equal("1 Datei wurde nicht gesichert", entry(result, one_failed)("message"))
         Assert.Equal("2 Dateien wurden nicht gesichert", entry(result, two_failed)("message"))
         Assert.Equal("Log-Datei ist nicht aktuell", entry(result, outdated)("message"))

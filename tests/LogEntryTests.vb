@@ -86,4 +86,18 @@ Public Class LogEntryTests
         Assert.Equal(0, sql(db, "select count(*) from Logs").Rows(0)(0))
     End Sub
 
+    <Fact>
+    Public Sub New_entry_saved_again_after_a_failed_save_is_stored_once()
+        open_settings().backup_new_btn.PerformClick()
+        Dim dialog As Einstellungen_Log = allgemein.f_einstellungen_Log
+        dialog.Log_Datei.Text = "/logs/new.log"
+        dialog.max_stunden.Text = "99999999999"
+        answer_message_box(DialogResult.OK)
+        dialog.save_btn.PerformClick()
+
+        dialog.max_stunden.Text = "24"
+        dialog.save_btn.PerformClick()
+        Assert.Equal(1, sql(db, "select count(*) from Logs").Rows(0)(0))
+    End Sub
+
 End Class

@@ -33,4 +33,26 @@ Public Class StartTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A database that cannot be opened is reported as such, and one without a settings row on the
+    ''' main window, which then closes itself.
+    ''' </summary>
+    <Fact>
+    Public Sub Start_reports_a_database_it_cannot_use()
+        Dim db As String = new_database()
+        allgemein.v_db_name = db & ".missing"
+        Assert.False(Database.db_connect(1, "", ""))
+
+        sql(db, "DELETE FROM einstellungen")
+        allgemein.MainForm.Timer_Maintenance_start.Enabled = False
+        allgemein.MainForm = New Form1
+        allgemein.v_db_name = db
+        Database.db_connect(1, "", "")
+        allgemein.LoadSettings()
+        Dim message As String = allgemein.MainForm.Status_fehler.Text
+        allgemein.MainForm = New Form1
+        allgemein.MainForm.Timer_Maintenance_start.Enabled = False
+        Assert.StartsWith("Auf die Tabelle 'einstellungen' kann nicht zugegriffen werden (", message)
+    End Sub
+
 End Class
