@@ -147,7 +147,7 @@ Public Class Einstellungen_Log
     ''' The two lines frame the checkbox row and the button row. Their end point of 900 lies beyond
     ''' the 736-pixel client width, so they always span the full form.
     ''' </summary>
-    Private Sub Einstellungen_backup_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
+    Private Sub Einstellungen_Log_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         'Oberen Balken zeichnen 
         Dim myPen As System.Drawing.Pen = New System.Drawing.Pen(System.Drawing.Color.DarkGray, 1.0F)
         Dim formGraphics As System.Drawing.Graphics = e.Graphics

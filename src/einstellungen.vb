@@ -163,7 +163,7 @@ Public Class einstellungen
 
 
     End Sub
-    Private Sub Timer_status_save_ausblenden_Tick(sender As Object, e As EventArgs) Handles Timer_status_ausblenden.Tick
+    Private Sub Timer_status_ausblenden_Tick(sender As Object, e As EventArgs) Handles Timer_status_ausblenden.Tick
         '###############################################################################
         'Fade-out Speicher-Meldung
 
@@ -202,7 +202,7 @@ Public Class einstellungen
 
         End Try
     End Sub
-    Private Sub backups_datagridview_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles Log_datagridview.CellContentClick
+    Private Sub Log_datagridview_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles Log_datagridview.CellContentClick
         'edit record
 
         Try
@@ -229,7 +229,7 @@ Public Class einstellungen
         einstellungen.backup_bearbeiten(0, 0)
 
     End Sub
-    Private Sub backups_datagridview_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles Log_datagridview.CellMouseEnter
+    Private Sub Log_datagridview_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles Log_datagridview.CellMouseEnter
         Dim row As Integer = e.RowIndex
         Dim col As Integer = e.ColumnIndex
         ' ColumnIndex is -1 over the row header, which has no entry in Columns.
@@ -423,7 +423,7 @@ Public Class einstellungen
 
     End Sub
 
-    Private Sub TextBox1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles max_attachment_size.KeyPress
+    Private Sub max_attachment_size_KeyPress(sender As Object, e As KeyPressEventArgs) Handles max_attachment_size.KeyPress
         Dim ch As Char
         ch = e.KeyChar
 
@@ -438,7 +438,7 @@ Public Class einstellungen
 
     End Sub
 
-    Private Sub TextBox2_KeyPress(sender As Object, e As KeyPressEventArgs) Handles max_mail_size.KeyPress
+    Private Sub max_mail_size_KeyPress(sender As Object, e As KeyPressEventArgs) Handles max_mail_size.KeyPress
         Dim ch As Char
         ch = e.KeyChar
 

@@ -9,7 +9,7 @@ Public Class LogEntryTests
     End Function
 
     Private Function edit_entry(row As Integer) As Einstellungen_Log
-        Dim handler As Reflection.MethodInfo = GetType(einstellungen).GetMethod("backups_datagridview_CellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim handler As Reflection.MethodInfo = GetType(einstellungen).GetMethod("Log_datagridview_CellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         handler.Invoke(allgemein.f_einstellungen, {allgemein.f_einstellungen.Log_datagridview, New DataGridViewCellEventArgs(0, row)})
         Return allgemein.f_einstellungen_Log
     End Function

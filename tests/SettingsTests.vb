@@ -48,7 +48,7 @@ Public Class SettingsTests
         dialog.send_mail.Checked = False
         Assert.False(dialog.SMTP_Server.Enabled Or dialog.SMTP_to.Enabled Or dialog.mail_pwd.Enabled)
 
-        For Each handler As String In {"SMTP_Server_Port_KeyPress", "TextBox1_KeyPress", "TextBox2_KeyPress"}
+        For Each handler As String In {"SMTP_Server_Port_KeyPress", "max_attachment_size_KeyPress", "max_mail_size_KeyPress"}
             Dim method As Reflection.MethodInfo = GetType(einstellungen).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Dim letter As New KeyPressEventArgs("a"c), digit As New KeyPressEventArgs("7"c)
             method.Invoke(dialog, {dialog, letter})
