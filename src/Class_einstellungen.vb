@@ -42,23 +42,23 @@ Public Class Class_einstellungen
                 End If
 
                 'controls setzen
-                Dim xsort As String = "Typ;"
+                Dim xskip As String = "Typ;"
                 Dim xtext As String = ""
 
                 ' If loading the row into the controls fails, the dialog is not shown.
-                If Not Class_h_Form.dt_load(f_einstellungen_Log, dt_log_einstellungen, -1, xsort, False, "Eintrag bearbeiten", xtext) Then Exit Sub
+                If Not Class_h_Form.dt_load(f_einstellungen_Log, dt_log_einstellungen, -1, xskip, False, "Eintrag bearbeiten", xtext) Then Exit Sub
 
                 .Text = "Eintrag bearbeiten"
                 .delete_btn.Visible = True
             End If
 
-            einstelllungen_Log_view()
+            einstellungen_Log_view()
 
             f_einstellungen_Log.Show()
         End With
     End Sub
 
-    Public Sub einstelllungen_Log_view()
+    Public Sub einstellungen_Log_view()
     End Sub
 
     Public Sub einstellungen_öffnen()

@@ -152,10 +152,10 @@ Public Class Class_h
             xeintrag = LCase(xeintrag)
             Dim xmlDoc As New System.Xml.XmlDocument()
             Dim rootNode As System.Xml.XmlNode
-            Dim xmlZaehler As System.Xml.XmlNode
+            Dim xmlAttribut As System.Xml.XmlNode
             Dim index As Integer
 
-            Dim xdruckerfound As Boolean = False
+            Dim xeintragfound As Boolean = False
 
             rootNode = xmlDoc.CreateNode(System.Xml.XmlNodeType.Element, "ScheissXML", "")
 
@@ -164,24 +164,24 @@ Public Class Class_h
                 index = InStr(iniline, "=")
                 If index > 0 Then
                     eintrag = LCase(Trim(Left(iniline, index - 1)))
-                    xmlZaehler = xmlDoc.CreateNode(System.Xml.XmlNodeType.Attribute, eintrag, "")
+                    xmlAttribut = xmlDoc.CreateNode(System.Xml.XmlNodeType.Attribute, eintrag, "")
                     If eintrag = xeintrag Then
                         eintrag = xwert_neu
-                        xdruckerfound = True
+                        xeintragfound = True
                     Else
 
                         eintrag = Mid(iniline, index + 1)
                     End If
                     'neu immer in kleinschrift
-                    xmlZaehler.Value = eintrag
-                    rootNode.Attributes.Append(xmlZaehler)
+                    xmlAttribut.Value = eintrag
+                    rootNode.Attributes.Append(xmlAttribut)
                 End If
             Loop
 
-            If Not xdruckerfound Then
-                xmlZaehler = xmlDoc.CreateNode(System.Xml.XmlNodeType.Attribute, xeintrag, "")
-                xmlZaehler.Value = xwert_neu
-                rootNode.Attributes.Append(xmlZaehler)
+            If Not xeintragfound Then
+                xmlAttribut = xmlDoc.CreateNode(System.Xml.XmlNodeType.Attribute, xeintrag, "")
+                xmlAttribut.Value = xwert_neu
+                rootNode.Attributes.Append(xmlAttribut)
             End If
 
             xmlDoc.AppendChild(rootNode)

@@ -64,9 +64,9 @@ Public Class Einstellungen_Log
                 Exit Sub
             End If
             'Speichern
-            Dim comit_wert As String = "Typ;WindowsAuthentication;Port"
+            Dim skip_felder As String = "Typ;WindowsAuthentication;Port"
             Dim save_error As String = ""
-            If Not Class_h_Form.dt_save(Me, dt_log_einstellungen, -1, comit_wert, False, "Speichern", save_error) Then
+            If Not Class_h_Form.dt_save(Me, dt_log_einstellungen, -1, skip_felder, False, "Speichern", save_error) Then
                 clsE.Log_status_show(save_error, True)
                 Exit Sub
             End If

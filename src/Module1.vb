@@ -162,9 +162,9 @@ Module Helpers
             ' Credentials are set only when both user and password are filled, otherwise
             ' SmtpClient keeps its defaults.
             If l_user <> "" And l_pwd <> "" Then
-                Dim niCread As New System.Net.NetworkCredential(l_user, l_pwd)
+                Dim l_credential As New System.Net.NetworkCredential(l_user, l_pwd)
                 sp.UseDefaultCredentials = False
-                sp.Credentials = niCread
+                sp.Credentials = l_credential
             End If
 
             'authentication
@@ -365,34 +365,34 @@ Module Helpers
     ''' whatever the local time zone.
     ''' </summary>
     Function date_to_wmidate(ByVal xdate As Date, ByVal xnull_uhr As Boolean) As String
-        Dim l_year As String
+        Dim l_wmidate As String
 
-        l_year = DatePart(DateInterval.Year, xdate)
-        l_year = l_year & Format(DatePart(DateInterval.Month, xdate), "00")
-        l_year = l_year & Format(DatePart(DateInterval.Day, xdate), "00")
+        l_wmidate = DatePart(DateInterval.Year, xdate)
+        l_wmidate = l_wmidate & Format(DatePart(DateInterval.Month, xdate), "00")
+        l_wmidate = l_wmidate & Format(DatePart(DateInterval.Day, xdate), "00")
 
         If xnull_uhr = True Then
-            l_year = l_year & "000000"
+            l_wmidate = l_wmidate & "000000"
         Else
-            l_year = l_year & Format(DatePart(DateInterval.Hour, xdate), "00")
-            l_year = l_year & Format(DatePart(DateInterval.Minute, xdate), "00")
-            l_year = l_year & Format(DatePart(DateInterval.Second, xdate), "00")
+            l_wmidate = l_wmidate & Format(DatePart(DateInterval.Hour, xdate), "00")
+            l_wmidate = l_wmidate & Format(DatePart(DateInterval.Minute, xdate), "00")
+            l_wmidate = l_wmidate & Format(DatePart(DateInterval.Second, xdate), "00")
         End If
 
-        l_year = l_year & ".000000"
-        l_year = l_year & "+060"
+        l_wmidate = l_wmidate & ".000000"
+        l_wmidate = l_wmidate & "+060"
 
-        date_to_wmidate = l_year
+        date_to_wmidate = l_wmidate
     End Function
 
     Function wmidate_to_date(ByVal xwmidate As String) As Date
-        Dim l_year As Date
+        Dim l_date As Date
 
         ' Only the first 14 characters are used, and fraction and offset are dropped. The rebuilt
         ' string is converted with the current culture.
-        l_year = Mid(xwmidate, 1, 4) & "/" & Mid(xwmidate, 5, 2) & "/" & Mid(xwmidate, 7, 2) & " " & Mid(xwmidate, 9, 2) & ":" & Mid(xwmidate, 11, 2) & ":" & Mid(xwmidate, 13, 2)
+        l_date = Mid(xwmidate, 1, 4) & "/" & Mid(xwmidate, 5, 2) & "/" & Mid(xwmidate, 7, 2) & " " & Mid(xwmidate, 9, 2) & ":" & Mid(xwmidate, 11, 2) & ":" & Mid(xwmidate, 13, 2)
 
-        wmidate_to_date = l_year
+        wmidate_to_date = l_date
     End Function
 
 End Module

@@ -207,7 +207,7 @@ Module allgemein
 
             Dim row As DataRow = dt_robocopy.Rows.Item(i)
 
-            log_robocopy_01(i)
+            log_robocopy(i)
 
         Next
 
@@ -217,7 +217,7 @@ Module allgemein
     ''' writes error and message, accepts the changes and returns, so a row carries only the first
     ''' problem found. Later counts and times stay unset.
     ''' </summary>
-    Sub log_robocopy_01(ByVal xrow As Int32)
+    Sub log_robocopy(ByVal xrow As Int32)
         Dim row As DataRow = dt_robocopy.Rows.Item(xrow)
 
 
@@ -297,7 +297,7 @@ Module allgemein
 
 
         Dim xfromfile As String
-        Dim xdateiendung As String
+        Dim xdatei_marker As String
         Dim i As Integer
         Dim ipos As Integer
 
@@ -351,34 +351,34 @@ Module allgemein
 
                 End If
 
-                xdateiendung = "    New File  "
+                xdatei_marker = "    New File  "
 
 
-                If InStr(xfromfile, xdateiendung, vbBinaryCompare) > 0 Then
+                If InStr(xfromfile, xdatei_marker, vbBinaryCompare) > 0 Then
 
                     file_new = file_new + 1
 
                 Else
                     ' The German "Neue Datei" marker must follow a tab, while the English one
                     ' needs no tab. InStr with vbBinaryCompare is case-sensitive for all markers.
-                    xdateiendung = vbTab & "    Neue Datei  "
+                    xdatei_marker = vbTab & "    Neue Datei  "
 
-                    If InStr(xfromfile, xdateiendung, vbBinaryCompare) > 0 Then
+                    If InStr(xfromfile, xdatei_marker, vbBinaryCompare) > 0 Then
 
                         file_new = file_new + 1
                     End If
 
                 End If
 
-                xdateiendung = "    Newer     "
+                xdatei_marker = "    Newer     "
 
-                If InStr(xfromfile, xdateiendung, vbBinaryCompare) > 0 Then
+                If InStr(xfromfile, xdatei_marker, vbBinaryCompare) > 0 Then
 
                     file_newer = file_newer + 1
                 Else
-                    xdateiendung = "    Neuer     "
+                    xdatei_marker = "    Neuer     "
 
-                    If InStr(xfromfile, xdateiendung, vbBinaryCompare) > 0 Then
+                    If InStr(xfromfile, xdatei_marker, vbBinaryCompare) > 0 Then
 
                         file_newer = file_newer + 1
                     End If
@@ -697,20 +697,20 @@ Module allgemein
             xattachment_size = 0
 
 
-            Dim xlog_size As Object
+            Dim xmax_attachment_size As Object
             ' Both limits are in KiB because they are compared with Log_Size_kb. They are read
             ' from the first settings row, and 2000 and 4000 are used when no value is set.
-            xlog_size = Database.GetValueOrDefault(dt_einstellungen, 0, "max_attachment_size", 2000)
+            xmax_attachment_size = Database.GetValueOrDefault(dt_einstellungen, 0, "max_attachment_size", 2000)
 
-            Dim xlog_size_total As Double = 0
-            Dim xmax_log_size_total As Double
-            xmax_log_size_total = Database.GetValueOrDefault(dt_einstellungen, 0, "max_mail_size", 4000)
+            Dim xlog_size As Double = 0
+            Dim xmax_mail_size As Double
+            xmax_mail_size = Database.GetValueOrDefault(dt_einstellungen, 0, "max_mail_size", 4000)
 
             For xindex = 0 To dt_robocopy.Rows.Count - 1
 
                 rtable = dt_robocopy.Rows.Item(xindex)
 
-                xlog_size_total = 0
+                xlog_size = 0
 
                 Try
 
@@ -764,12 +764,12 @@ Module allgemein
                 End Try
 
 
-                ' Despite its name, this holds only the current row's log size in KiB. It is reset
-                ' for every row and decides whether this one log is attached.
-                xlog_size_total = 0
+                ' The current row's log size in KiB. It is reset for every row and decides whether
+                ' this one log is attached.
+                xlog_size = 0
 
                 If Not IsDBNull(rtable.Item("Log_Size_kb")) Then
-                    xlog_size_total = rtable.Item("Log_Size_kb")
+                    xlog_size = rtable.Item("Log_Size_kb")
 
                     xtext = xtext & p_text
 
@@ -839,12 +839,12 @@ Module allgemein
 
                         ' Only logs with a known, non-zero size below max_attachment_size are
                         ' attached. The file must also still exist at mail time.
-                        If xlog_size_total > 0 And xlog_size_total < xlog_size Then
+                        If xlog_size > 0 And xlog_size < xmax_attachment_size Then
 
                             ' Logs are attached greedily in row order. With the defaults 2000/4000
                             ' and logs of 1500, 1800 and 900 KiB, the first two are attached
                             ' (total 3300). The 900 is skipped because 4200 is not below 4000.
-                            If xattachment_size + xlog_size_total < xmax_log_size_total Then
+                            If xattachment_size + xlog_size < xmax_mail_size Then
                                 If Not IsDBNull(rtable.Item("Log_datei")) Then
 
                                     If File.Exists(rtable.Item("Log_datei")) Then
@@ -853,7 +853,7 @@ Module allgemein
                                         xprotokoll(i) = rtable.Item("Log_datei").ToString
 
                                         i = i + 1
-                                        xattachment_size = xattachment_size + xlog_size_total
+                                        xattachment_size = xattachment_size + xlog_size
                                     End If
                                 End If
                             End If

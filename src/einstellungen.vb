@@ -211,11 +211,11 @@ Public Class einstellungen
             ' For a click on the header row, RowIndex is -1 and this lookup throws; the empty
             ' Catch ignores it. The event fires for any column with content, not only the edit
             ' icon.
-            Dim user_id As Long = Log_datagridview.Item("ID", row_index).Value
+            Dim log_id As Long = Log_datagridview.Item("ID", row_index).Value
 
             ' Existing rows pass their ID and a one-based row number. A new entry passes 0 and 0,
             ' so row 0 marks a new record.
-            einstellungen.backup_bearbeiten(user_id, row_index + 1)
+            einstellungen.backup_bearbeiten(log_id, row_index + 1)
 
         Catch ex As Exception
 
