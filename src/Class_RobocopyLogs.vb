@@ -24,7 +24,7 @@ Public Class Class_RobocopyLogs
                 Exit Function
             End If
 
-            Dim column As New System.Data.DataColumn()
+            Dim column As System.Data.DataColumn
 
             column = New System.Data.DataColumn()
             column.ColumnName = "Error"

@@ -21,7 +21,6 @@ Public Class Class_h
         Dim rückgabe As Boolean = False
 
         Try
-            Dim proc As New Process
             Process.Start(xprogramm)
             rückgabe = True
         Catch ex As Exception

@@ -13,7 +13,7 @@ Public Class Einstellungen_Log
                 clsE.Log_status_show(cerror, True)
                 Exit Sub
             Else
-                If CStr(Class_h_Form_Controls.textbox_nz(O_Control, "")) = "" Then
+                If Class_h_Form_Controls.textbox_nz(O_Control, "") = "" Then
                     cerror = "Es wurde kein Server eingegeben."
                     clsE.Log_status_show(cerror, True)
                     O_Control.Focus()
@@ -27,7 +27,7 @@ Public Class Einstellungen_Log
                 clsE.Log_status_show(cerror, True)
                 Exit Sub
             Else
-                If CStr(Class_h_Form_Controls.textbox_nz(O_Control, "")) = "" Then
+                If Class_h_Form_Controls.textbox_nz(O_Control, "") = "" Then
                     cerror = "Es wurde keine Log-Datei eingegeben."
                     clsE.Log_status_show(cerror, True)
                     O_Control.Focus()

@@ -419,7 +419,7 @@ Module Database
 
     Sub h_db_close()
         On Error Resume Next
-        If allgemein.Connection.State = 0 Then
+        If allgemein.Connection.State = ConnectionState.Closed Then
             Exit Sub
         End If
 

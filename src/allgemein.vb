@@ -205,8 +205,6 @@ Module allgemein
 
         For i = 0 To dt_robocopy.Rows.Count - 1
 
-            Dim row As DataRow = dt_robocopy.Rows.Item(i)
-
             log_robocopy(i)
 
         Next
@@ -218,8 +216,6 @@ Module allgemein
     ''' problem found. Later counts and times stay unset.
     ''' </summary>
     Sub log_robocopy(ByVal xrow As Int32)
-        Dim row As DataRow = dt_robocopy.Rows.Item(xrow)
-
 
         MainForm.Status.Text = "Logs ermitteln ..."
 
@@ -253,7 +249,6 @@ Module allgemein
         End If
 
         Dim xlog_file As String
-        Dim xtext As String
 
         Dim xstart_text As String = ""
         Dim xende_text As String = ""
@@ -298,15 +293,12 @@ Module allgemein
 
         Dim xfromfile As String
         Dim xdatei_marker As String
-        Dim i As Integer
         Dim ipos As Integer
 
-        Dim ifldindex As Int32
         Dim xlang As String
 
         Dim file_new As Int32 = 0
         Dim file_newer As Int32 = 0
-        Dim xvar As String
         xlang = "en"
 
         Try
@@ -651,20 +643,13 @@ Module allgemein
         Dim i As Int32 = 0
         create_mail = False
 
-        Dim dv As New DataView
-
         Dim xindex As Int32
-        Dim xwert As Double
         Dim xtext As String = ""
-        Dim xboarder As String = ""
         Dim rtable As DataRow
         Dim p_text As String
 
-        Dim xattement_size As Double
-
         Dim h As New Class_RobocopyLogs
 
-        Dim message As String
         Dim xerror_global As Boolean = False
 
         Try
@@ -689,9 +674,6 @@ Module allgemein
             xtext = xtext & "</style></head>"
 
             xtext = xtext & "<body style=" & Chr(34) & "font-family:Verdana; font-size:8pt; font-weight:normal; color:black; &" & Chr(34) & ">"
-
-            xattement_size = 0
-
 
             Dim xattachment_size As Double
             xattachment_size = 0

@@ -230,8 +230,6 @@ Public Class einstellungen
 
     End Sub
     Private Sub Log_datagridview_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles Log_datagridview.CellMouseEnter
-        Dim row As Integer = e.RowIndex
-        Dim col As Integer = e.ColumnIndex
         ' ColumnIndex is -1 over the row header, which has no entry in Columns.
         If e.ColumnIndex < 0 Then
             Log_datagridview.Cursor = Cursors.Default
@@ -399,8 +397,7 @@ Public Class einstellungen
 
 
         Catch ex As Exception
-            Dim status_save As String = Err.Description
-            class_eins.status_show(Me, status_save, True)
+            class_eins.status_show(Me, Err.Description, True)
 
 
         End Try
