@@ -26,18 +26,18 @@ Public Class Class_einstellungen
             ' xid 0 means a new entry with defaults. Any other value loads that row from Logs.
             If xid = 0 Then
                 .Text = "Neuer Eintrag"
-                .Server.Text = class_h_environment.computer
+                .Server.Text = Class_h_environment.computer
                 .delete_btn.Visible = False
                 .active.Checked = True
                 .max_stunden.Text = 24             'Set-up hier eintragen (24 = 1 tag)
             Else
                 ' db_to_dt reports failure only through error_description, so it must be cleared
                 ' first.
-                class_h.error_description = ""
+                Class_h.error_description = ""
                 dt_log_einstellungen = class_h_db.db_to_dt("select * from Logs where id =" & xid, False, "")
 
-                If class_h.error_description <> "" Then
-                    MsgBox("Beim Laden des Eintrags ist ein Fehler aufgetreten (" & class_h.error_description & ").", MsgBoxStyle.Critical, vcaption)
+                If Class_h.error_description <> "" Then
+                    MsgBox("Beim Laden des Eintrags ist ein Fehler aufgetreten (" & Class_h.error_description & ").", MsgBoxStyle.Critical, vcaption)
                     Exit Sub
                 End If
 
@@ -67,11 +67,11 @@ Public Class Class_einstellungen
         ' Without a database name nothing opens.
         If v_db_name <> "" Then
             robocopylogs.status_fehler_show("", True)
-            class_h.error_description = ""
+            Class_h.error_description = ""
             dt_einstellungen = class_h_db.db_to_dt("select * from einstellungen", True, "")
 
-            If class_h.error_description <> "" Then
-                robocopylogs.status_fehler_show(class_h.error_description, True)
+            If Class_h.error_description <> "" Then
+                robocopylogs.status_fehler_show(Class_h.error_description, True)
                 Exit Sub
             End If
 
@@ -125,10 +125,10 @@ Public Class Class_einstellungen
 
         Try
             Dim robocopylogs As New Class_RobocopyLogs
-            class_h.error_description = ""
+            Class_h.error_description = ""
             dt_log_einstellungen = class_h_db.db_to_dt("select * from Logs order by server, Log_datei", True, "")
-            If class_h.error_description <> "" Then
-                robocopylogs.status_fehler_show("Beim Laden der Einstellungen (Logs) ist ein Fehler aufgetreten (" & class_h.error_description & ").", True)
+            If Class_h.error_description <> "" Then
+                robocopylogs.status_fehler_show("Beim Laden der Einstellungen (Logs) ist ein Fehler aufgetreten (" & Class_h.error_description & ").", True)
                 Exit Function
             End If
 

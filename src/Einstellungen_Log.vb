@@ -7,13 +7,13 @@ Public Class Einstellungen_Log
         clsE.Log_status_show("", False)
         Try
             Dim cfeld As String = "Server"
-            Dim O_Control As Control = Class_h_Form_Controls.control_get_by_name(Me, cfeld)
+            Dim O_Control As Control = Class_h_form_controls.control_get_by_name(Me, cfeld)
             If IsNothing(O_Control) Then
                 cerror = "Das Feld '" & cfeld & "' wurde nicht gefunden."
                 clsE.Log_status_show(cerror, True)
                 Exit Sub
             Else
-                If Class_h_Form_Controls.textbox_nz(O_Control, "") = "" Then
+                If Class_h_form_controls.textbox_nz(O_Control, "") = "" Then
                     cerror = "Es wurde kein Server eingegeben."
                     clsE.Log_status_show(cerror, True)
                     O_Control.Focus()
@@ -21,13 +21,13 @@ Public Class Einstellungen_Log
                 End If
             End If
             cfeld = "Log_datei"
-            O_Control = Class_h_Form_Controls.control_get_by_name(Me, cfeld)
+            O_Control = Class_h_form_controls.control_get_by_name(Me, cfeld)
             If IsNothing(O_Control) Then
                 cerror = "Das Feld '" & cfeld & "' wurde nicht gefunden."
                 clsE.Log_status_show(cerror, True)
                 Exit Sub
             Else
-                If Class_h_Form_Controls.textbox_nz(O_Control, "") = "" Then
+                If Class_h_form_controls.textbox_nz(O_Control, "") = "" Then
                     cerror = "Es wurde keine Log-Datei eingegeben."
                     clsE.Log_status_show(cerror, True)
                     O_Control.Focus()
