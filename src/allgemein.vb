@@ -645,7 +645,7 @@ Module allgemein
 
         Dim xindex As Int32
         Dim xtext As String = ""
-        Dim rtable As DataRow
+        Dim row As DataRow
         Dim p_text As String
 
         Dim h As New Class_RobocopyLogs
@@ -690,7 +690,7 @@ Module allgemein
 
             For xindex = 0 To dt_robocopy.Rows.Count - 1
 
-                rtable = dt_robocopy.Rows.Item(xindex)
+                row = dt_robocopy.Rows.Item(xindex)
 
                 xlog_size = 0
 
@@ -698,28 +698,28 @@ Module allgemein
 
                     ' A row whose error is still DBNull is reported in red like a failed row and
                     ' makes the whole mail an error mail.
-                    If IsDBNull(rtable.Item("error")) Then
+                    If IsDBNull(row.Item("error")) Then
 
                         ' p_text sets the span class used for every detail line of this row.
                         p_text = "<span class =" & Chr(34) & "error" & Chr(34) & ">"
 
                         xerror_global = True
                         xtext = xtext & "<h2>"
-                        xtext = xtext & rtable.Item("log_datei")
-                        If Not IsDBNull(rtable.Item("dauer")) Then
-                            xtext = xtext & " (Dauer: " & rtable.Item("dauer") & ")"
+                        xtext = xtext & row.Item("log_datei")
+                        If Not IsDBNull(row.Item("dauer")) Then
+                            xtext = xtext & " (Dauer: " & row.Item("dauer") & ")"
 
                         End If
                         xtext = xtext & "</h2>"
-                    ElseIf rtable.Item("error") = True Then
+                    ElseIf row.Item("error") = True Then
 
                         p_text = "<span class =" & Chr(34) & "error" & Chr(34) & ">"
 
                         xerror_global = True
                         xtext = xtext & "<h2>"
-                        xtext = xtext & rtable.Item("log_datei")
-                        If Not IsDBNull(rtable.Item("dauer")) Then
-                            xtext = xtext & " (Dauer: " & rtable.Item("dauer") & ")"
+                        xtext = xtext & row.Item("log_datei")
+                        If Not IsDBNull(row.Item("dauer")) Then
+                            xtext = xtext & " (Dauer: " & row.Item("dauer") & ")"
 
                         End If
                         xtext = xtext & "</h2>"
@@ -728,9 +728,9 @@ Module allgemein
                         p_text = "<span class =" & Chr(34) & "OK" & Chr(34) & ">"
 
                         xtext = xtext & "<h1>"
-                        xtext = xtext & rtable.Item("log_datei")
-                        If Not IsDBNull(rtable.Item("dauer")) Then
-                            xtext = xtext & " (Dauer: " & rtable.Item("dauer") & ")"
+                        xtext = xtext & row.Item("log_datei")
+                        If Not IsDBNull(row.Item("dauer")) Then
+                            xtext = xtext & " (Dauer: " & row.Item("dauer") & ")"
 
                         End If
                         xtext = xtext & "</h1>"
@@ -750,66 +750,66 @@ Module allgemein
                 ' this one log is attached.
                 xlog_size = 0
 
-                If Not IsDBNull(rtable.Item("Log_Size_kb")) Then
-                    xlog_size = rtable.Item("Log_Size_kb")
+                If Not IsDBNull(row.Item("Log_Size_kb")) Then
+                    xlog_size = row.Item("Log_Size_kb")
 
                     xtext = xtext & p_text
 
 
-                    xtext = xtext & "Logfile-Größe: " & h.logfile_size_text(rtable.Item("Log_Size_kb"))
+                    xtext = xtext & "Logfile-Größe: " & h.logfile_size_text(row.Item("Log_Size_kb"))
                     xtext = xtext & "</span><br>"
                 End If
 
 
-                If Not IsDBNull(rtable.Item("start")) Then
+                If Not IsDBNull(row.Item("start")) Then
                     xtext = xtext & p_text
-                    xtext = xtext & "Beginn: " & rtable.Item("start")
+                    xtext = xtext & "Beginn: " & row.Item("start")
                     xtext = xtext & "</span><br>"
                 End If
-                If Not IsDBNull(rtable.Item("Ende")) Then
+                If Not IsDBNull(row.Item("Ende")) Then
                     xtext = xtext & p_text
-                    xtext = xtext & "Ende: " & rtable.Item("Ende")
+                    xtext = xtext & "Ende: " & row.Item("Ende")
                     xtext = xtext & "</span><br>"
                 End If
-                If Not IsDBNull(rtable.Item("File_Failed")) Then
+                If Not IsDBNull(row.Item("File_Failed")) Then
                     xtext = xtext & p_text
-                    xtext = xtext & "Files (failed): " & rtable.Item("file_failed")
+                    xtext = xtext & "Files (failed): " & row.Item("file_failed")
                     xtext = xtext & "</span><br>"
                 End If
 
 
-                If Not IsDBNull(rtable.Item("File_copied")) Then
+                If Not IsDBNull(row.Item("File_copied")) Then
                     xtext = xtext & p_text
-                    xtext = xtext & "Files (copied): " & rtable.Item("file_copied")
-                    If Not IsDBNull(rtable.Item("file_copied_bytes")) Then
-                        xtext = xtext & " (" & rtable.Item("file_copied_bytes") & ")"
+                    xtext = xtext & "Files (copied): " & row.Item("file_copied")
+                    If Not IsDBNull(row.Item("file_copied_bytes")) Then
+                        xtext = xtext & " (" & row.Item("file_copied_bytes") & ")"
                     End If
                     xtext = xtext & "</span><br>"
                 End If
 
-                If Not IsDBNull(rtable.Item("File_new")) Then
+                If Not IsDBNull(row.Item("File_new")) Then
                     xtext = xtext & p_text
-                    xtext = xtext & "Files (new): " & rtable.Item("file_new")
+                    xtext = xtext & "Files (new): " & row.Item("file_new")
                     xtext = xtext & "</span><br>"
                 End If
-                If Not IsDBNull(rtable.Item("File_newer")) Then
+                If Not IsDBNull(row.Item("File_newer")) Then
                     xtext = xtext & p_text
-                    xtext = xtext & "Files (newer): " & rtable.Item("file_newer")
+                    xtext = xtext & "Files (newer): " & row.Item("file_newer")
                     xtext = xtext & "</span><br>"
                 End If
 
-                If Not IsDBNull(rtable.Item("File_extra")) Then
+                If Not IsDBNull(row.Item("File_extra")) Then
                     xtext = xtext & p_text
-                    xtext = xtext & "Files (extra): " & rtable.Item("file_extra")
-                    If Not IsDBNull(rtable.Item("file_extra_bytes")) Then
-                        xtext = xtext & " (" & rtable.Item("file_extra_bytes") & ")"
+                    xtext = xtext & "Files (extra): " & row.Item("file_extra")
+                    If Not IsDBNull(row.Item("file_extra_bytes")) Then
+                        xtext = xtext & " (" & row.Item("file_extra_bytes") & ")"
                     End If
 
                     xtext = xtext & "</span><br>"
                 End If
-                If Not IsDBNull(rtable.Item("Message")) Then
+                If Not IsDBNull(row.Item("Message")) Then
                     xtext = xtext & p_text
-                    xtext = xtext & "Fehler: " & rtable.Item("Message")
+                    xtext = xtext & "Fehler: " & row.Item("Message")
                     xtext = xtext & "</span><br>"
                 End If
 
@@ -827,12 +827,12 @@ Module allgemein
                             ' and logs of 1500, 1800 and 900 KiB, the first two are attached
                             ' (total 3300). The 900 is skipped because 4200 is not below 4000.
                             If xattachment_size + xlog_size < xmax_mail_size Then
-                                If Not IsDBNull(rtable.Item("Log_datei")) Then
+                                If Not IsDBNull(row.Item("Log_datei")) Then
 
-                                    If File.Exists(rtable.Item("Log_datei")) Then
+                                    If File.Exists(row.Item("Log_datei")) Then
 
 
-                                        xprotokoll(i) = rtable.Item("Log_datei").ToString
+                                        xprotokoll(i) = row.Item("Log_datei").ToString
 
                                         i = i + 1
                                         xattachment_size = xattachment_size + xlog_size
